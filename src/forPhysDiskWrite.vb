@@ -1,0 +1,45 @@
+Public Class forPhysDiskWrite
+    '>>> Variablen
+    Public fsFullFileName As String = ""
+    Public fsSelectedDrive As String = ""
+    '<<< Variablen
+    Private Sub butOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOk.Click
+        On Error Resume Next
+        Dim sTemp As String = ""
+        Dim sTemp2 As String = ""
+
+        ' Only the last character of the drive name is passed as the drive number, e.g. "Disk 3"
+        ' gives 3.
+        sTemp = Microsoft.VisualBasic.Right(fsSelectedDrive, 1)
+
+        If Not IsNumeric(sTemp) Then
+            MsgBox("Fehler beim bestimmen der ID! Image wurde nicht geladen", MsgBoxStyle.Exclamation, gfApplication(enApplication.Title))
+            Exit Sub
+        End If
+        If chbRemove2GBWarning.Checked Then
+            ' The trailing space keeps the flag apart from "-d".
+            sTemp2 = "-u "
+        End If
+
+        ' Answering No leaves the dialog open and writes nothing.
+        If MsgBox("WARNUNG:" & vbNewLine & "Möchten Sie die Disk '" & fsSelectedDrive & "' wirklich überschreiben? Wichtig: Dieser Schritt kann NICHT Rückgängig gemacht werden!", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, gfApplication(enApplication.Title)) = MsgBoxResult.Yes Then
+            Call gsSetCursor(Cursors.WaitCursor)
+
+            ' physdiskwrite [-u] [-y] -d drive-number = file-name
+
+            Shell(goExePhysDiskWrite.FullName & " " & sTemp2 & "-d " & sTemp & " " & Chr(34) & fsFullFileName & Chr(34), AppWinStyle.NormalFocus, True)
+
+            ' Shell waits for the tool to exit, so OK is returned only after the write has ended.
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        End If
+    End Sub
+    Private Sub butAbbrechen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAbbrechen.Click
+        On Error Resume Next
+
+        Call gsSetCursor(Cursors.WaitCursor)
+
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+End Class

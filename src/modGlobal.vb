@@ -1,0 +1,68 @@
+Option Strict ON
+Imports System.Windows.Forms
+Module modGlobal
+    Public Const gsVersionPhysDiskWrite As String = "v0.5.3"
+    Public goExePhysDiskWrite As System.IO.FileInfo
+    Public goFilesImg() As System.IO.FileInfo
+
+    ''' <summary>
+    ''' Runs the utility without arguments and takes its output from the first "v" up to the next
+    ''' space as the version. Returns True only if that matches gsVersionPhysDiskWrite, ignoring
+    ''' case.
+    ''' </summary>
+    Public Function gfCheckVersionPhysDiskWrite(ByVal loFilename As System.IO.FileInfo) _
+        As Boolean
+        On Error Resume Next
+
+        Dim fRet As Boolean
+        Dim leProcess As Process
+        Dim lsRet As String = ""
+        Dim llLoop As Integer = 0
+        Dim sC As String = ""
+        Dim bV As Boolean = False
+        Dim lsVersion As String = ""
+
+        leProcess = New Process
+        With leProcess
+            .StartInfo.UseShellExecute = False
+            .StartInfo.RedirectStandardOutput = True
+            .StartInfo.FileName = loFilename.FullName
+            .Start()
+            .WaitForExit()
+        End With
+
+        lsRet = leProcess.StandardOutput.ReadToEnd
+
+
+        ' The output "tool v0.5.3 ok" yields "v0.5.3". A "v" inside a word also starts the
+        ' capture. Output without any "v", or a utility that fails to start, gives False.
+        For llLoop = 1 To Len(lsRet)
+            sC = LCase(Mid(lsRet, llLoop, 1))
+            If sC = "v" Then
+                bV = True
+            End If
+
+            If bV = True Then
+                If sC = " " Then
+                    Exit For
+                Else
+                    lsVersion = lsVersion & sC
+                End If
+            End If
+
+        Next llLoop
+
+
+        If LCase(lsVersion) = LCase(gsVersionPhysDiskWrite) Then
+            fRet = True
+        Else
+            fRet = False
+        End If
+
+        Return fRet
+
+    End Function
+
+
+
+End Module
