@@ -1,0 +1,64 @@
+Public Class PhysDiskWriteTests
+    Inherits StandInMachine
+
+    Private ReadOnly moImage As Byte() = Enumerable.Range(0, 4096).Select(Function(llByte) CByte(llByte Mod 251)).ToArray()
+
+    Private Shared ReadOnly moOk As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butOk, Nothing)
+    Private Shared ReadOnly moAbbrechen As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butAbbrechen, Nothing)
+
+    Public Sub New()
+        goExePhysDiskWrite = New IO.FileInfo(gfSetFilename(gfApplication(enApplication.ExePath), "physdiskwrite.exe", "\"))
+    End Sub
+
+    ''' <summary>Opens the dialog as forStart hands it on, for a new image and the given drive.</summary>
+    Private Function gfShowDialog(lsDrive As String, lbRemove2GB As Boolean) As DialogResult
+        Dim lsImage As String = IO.Path.Combine(msFolder, "test.img")
+        IO.File.WriteAllBytes(lsImage, moImage)
+        Using loDialog As New forPhysDiskWrite
+            loDialog.fsFullFileName = lsImage
+            loDialog.fsSelectedDrive = lsDrive
+            loDialog.chbRemove2GBWarning.Checked = lbRemove2GB
+            Return loDialog.ShowDialog()
+        End Using
+    End Function
+
+    Private Function gfDiskFile(lsDrive As String) As String
+        Return IO.Path.Combine(msFolder, "PHYSICALDRIVE" & lsDrive & ".disk")
+    End Function
+
+    <Fact>
+    Public Sub CheckVersion_AcceptsTheToolBesideTheProgramAndRejectsAnotherVersion()
+        Assert.True(gfCheckVersionPhysDiskWrite(goExePhysDiskWrite))
+
+        Dim lsOther As String = IO.Path.Combine(msFolder, "other-tool")
+        IO.File.WriteAllText(lsOther, "#!/bin/sh" & vbLf & "echo 'tool v0.5.2 ok'" & vbLf)
+        Process.Start("chmod", "+x " & lsOther).WaitForExit()
+        Assert.False(gfCheckVersionPhysDiskWrite(New IO.FileInfo(lsOther)))
+    End Sub
+
+    <Fact>
+    Public Sub OkAndYes_WritesTheImageToTheDisk()
+        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
+        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE1", False))
+        Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("1")))
+    End Sub
+
+    <Fact>
+    Public Sub DiskOver2GB_IsWrittenOnlyWithTheOption()
+        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
+        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE0", False))
+        Assert.False(IO.File.Exists(gfDiskFile("0")))
+
+        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
+        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE0", True))
+        Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("0")))
+    End Sub
+
+    <Fact>
+    Public Sub DeviceIdWithoutDigit_WritesNothing()
+        gsClickInTurn(moOk, gfMessageBoxButton("OK"), moAbbrechen)
+        Assert.Equal(DialogResult.Cancel, gfShowDialog("\\.\PHYSICALDRIVEX", False))
+        Assert.Empty(IO.Directory.GetFiles(msFolder, "*.disk"))
+    End Sub
+
+End Class
