@@ -22,6 +22,12 @@ Public Class PhysDiskWriteTests
         End Using
     End Function
 
+    ''' <summary>Opens the dialog, clicks Ok and answers the confirmation with Yes, as a user would.</summary>
+    Private Function gfWriteConfirmed(lsDrive As String, lbRemove2GB As Boolean) As DialogResult
+        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
+        Return gfShowDialog(lsDrive, lbRemove2GB)
+    End Function
+
     Private Function gfDiskFile(lsDrive As String) As String
         Return IO.Path.Combine(msFolder, "PHYSICALDRIVE" & lsDrive & ".disk")
     End Function
@@ -38,19 +44,16 @@ Public Class PhysDiskWriteTests
 
     <Fact>
     Public Sub OkAndYes_WritesTheImageToTheDisk()
-        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
-        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE1", False))
+        Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE1", False))
         Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("1")))
     End Sub
 
     <Fact>
     Public Sub DiskOver2GB_IsWrittenOnlyWithTheOption()
-        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
-        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE0", False))
+        Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE0", False))
         Assert.False(IO.File.Exists(gfDiskFile("0")))
 
-        gsClickInTurn(moOk, gfMessageBoxButton("Yes"))
-        Assert.Equal(DialogResult.OK, gfShowDialog("\\.\PHYSICALDRIVE0", True))
+        Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE0", True))
         Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("0")))
     End Sub
 
