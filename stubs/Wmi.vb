@@ -24,12 +24,12 @@ Public Class WmiStandInService
     ''' </summary>
     Public Function ExecQuery(lsQuery As String) As Object
         Dim loDisks As List(Of StandInDisk) = gfReadStandInDisks()
-        If System.Text.RegularExpressions.Regex.IsMatch(lsQuery, "^\s*SELECT\s+\*\s+FROM\s+Win32_DiskDrive\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+        If Regex.IsMatch(lsQuery, "^\s*SELECT\s+\*\s+FROM\s+Win32_DiskDrive\s*$", RegexOptions.IgnoreCase) Then
             Return loDisks
         End If
 
-        Dim loMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(lsQuery,
-            "^\s*ASSOCIATORS\s+OF\s+\{(\w+)\.DeviceID=""(.*)""\}\s+WHERE\s+AssocClass\s*=\s*(\w+)\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim loMatch As Match = Regex.Match(lsQuery,
+            "^\s*ASSOCIATORS\s+OF\s+\{(\w+)\.DeviceID=""(.*)""\}\s+WHERE\s+AssocClass\s*=\s*(\w+)\s*$", RegexOptions.IgnoreCase)
         If loMatch.Success Then
             Dim lsKey As String = loMatch.Groups(2).Value.Replace("\\", "\")
             Select Case LCase(loMatch.Groups(1).Value & " " & loMatch.Groups(3).Value)
