@@ -7,8 +7,8 @@ Module modGlobal
 
     ''' <summary>
     ''' Runs the utility without arguments and takes its output from the first "v" up to the next
-    ''' space as the version. Returns True only if that matches gsVersionPhysDiskWrite, ignoring
-    ''' case.
+    ''' space or line break as the version. Returns True only if that matches
+    ''' gsVersionPhysDiskWrite, ignoring case.
     ''' </summary>
     Public Function gfCheckVersionPhysDiskWrite(ByVal loFilename As System.IO.FileInfo) _
         As Boolean
@@ -28,10 +28,11 @@ Module modGlobal
             .StartInfo.RedirectStandardOutput = True
             .StartInfo.FileName = loFilename.FullName
             .Start()
+            ' The output is read before waiting, so a full output pipe cannot stall the utility.
+            lsRet = .StandardOutput.ReadToEnd
             .WaitForExit()
         End With
-
-        lsRet = leProcess.StandardOutput.ReadToEnd
+        leProcess.Dispose()
 
 
         ' The output "tool v0.5.3 ok" yields "v0.5.3". A "v" inside a word also starts the
@@ -43,7 +44,7 @@ Module modGlobal
             End If
 
             If bV = True Then
-                If sC = " " Then
+                If sC = " " Or sC = vbCr Or sC = vbLf Then
                     Exit For
                 Else
                     lsVersion = lsVersion & sC

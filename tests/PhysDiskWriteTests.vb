@@ -32,14 +32,23 @@ Public Class PhysDiskWriteTests
         Return IO.Path.Combine(msFolder, "PHYSICALDRIVE" & lsDrive & ".disk")
     End Function
 
+    ''' <summary>A tool that runs the given shell commands.</summary>
+    Private Function gfTool(lsCommands As String) As IO.FileInfo
+        Dim lsTool As String = IO.Path.Combine(msFolder, "tool-" & Guid.NewGuid().ToString("N"))
+        IO.File.WriteAllText(lsTool, "#!/bin/sh" & vbLf & lsCommands & vbLf)
+        Process.Start("chmod", "+x " & lsTool).WaitForExit()
+        Return New IO.FileInfo(lsTool)
+    End Function
+
     <Fact>
     Public Sub CheckVersion_AcceptsTheToolBesideTheProgramAndRejectsAnotherVersion()
         Assert.True(gfCheckVersionPhysDiskWrite(goExePhysDiskWrite))
+        Assert.False(gfCheckVersionPhysDiskWrite(gfTool("echo 'tool v0.5.2 ok'")))
+        Assert.True(gfCheckVersionPhysDiskWrite(gfTool("echo 'tool v0.5.3'; echo 'usage: tool -d N file'")))
 
-        Dim lsOther As String = IO.Path.Combine(msFolder, "other-tool")
-        IO.File.WriteAllText(lsOther, "#!/bin/sh" & vbLf & "echo 'tool v0.5.2 ok'" & vbLf)
-        Process.Start("chmod", "+x " & lsOther).WaitForExit()
-        Assert.False(gfCheckVersionPhysDiskWrite(New IO.FileInfo(lsOther)))
+        ' More output than a pipe holds.
+        Dim loLongOutput As Task(Of Boolean) = Task.Run(Function() gfCheckVersionPhysDiskWrite(gfTool("echo 'tool v0.5.3 ok'; seq 100000")))
+        Assert.True(loLongOutput.Wait(30000) AndAlso loLongOutput.Result)
     End Sub
 
     <Fact>
