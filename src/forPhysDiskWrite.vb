@@ -8,9 +8,9 @@ Public Class forPhysDiskWrite
         Dim sTemp As String = ""
         Dim sTemp2 As String = ""
 
-        ' Only the last character of the drive name is passed as the drive number, e.g. "Disk 3"
-        ' gives 3.
-        sTemp = Microsoft.VisualBasic.Right(fsSelectedDrive, 1)
+        ' The digits at the end of the drive name are passed as the drive number, e.g. "Disk 3"
+        ' gives 3 and "Disk 12" gives 12.
+        sTemp = Mid(fsSelectedDrive, Len(fsSelectedDrive.TrimEnd("0123456789".ToCharArray())) + 1)
 
         If Not IsNumeric(sTemp) Then
             MsgBox("Fehler beim bestimmen der ID! Image wurde nicht geladen", MsgBoxStyle.Exclamation, gfApplication(enApplication.Title))

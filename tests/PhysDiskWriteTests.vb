@@ -55,6 +55,10 @@ Public Class PhysDiskWriteTests
     Public Sub OkAndYes_WritesTheImageToTheDisk()
         Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE1", False))
         Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("1")))
+
+        gsDescribeDisks(csDisks & vbLf & "disk|\\.\PHYSICALDRIVE10|Tenth Disk|Removable Media|USB|1000000")
+        Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE10", False))
+        Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("10")))
     End Sub
 
     <Fact>
