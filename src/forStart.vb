@@ -255,6 +255,8 @@ Public Class forStart
                 Select Case ldrStruct
                     Case System.Windows.Forms.DialogResult.OK
                         forPhysDiskWrite.fsFullFileName = Me.ofdDialog.FileName
+                        ' Emptied first, so with no row selected the dialog gets no drive, not the last one.
+                        forPhysDiskWrite.fsSelectedDrive = ""
                         forPhysDiskWrite.fsSelectedDrive = Me.livDrives.SelectedItems(0).Text   'DeviceId!
                         ldrStruct = forPhysDiskWrite.ShowDialog()
 

@@ -6,6 +6,13 @@ Public Class PhysDiskWriteTests
     Private Shared ReadOnly moOk As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butOk, Nothing)
     Private Shared ReadOnly moAbbrechen As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butAbbrechen, Nothing)
 
+    ''' <summary>Types the image's path into Mono's file dialog and picks its Open button.</summary>
+    Private Function gfOpenImage(loForm As Form) As Button
+        Dim loOpen As Button = gfMessageBoxButton("Open")(loForm)
+        If loOpen IsNot Nothing Then loForm.Controls.OfType(Of ComboBox)().First(Function(loBox) loBox.DropDownStyle = ComboBoxStyle.DropDown).Text = IO.Path.Combine(msFolder, "test.img")
+        Return loOpen
+    End Function
+
     Public Sub New()
         goExePhysDiskWrite = New IO.FileInfo(gfSetFilename(gfApplication(enApplication.ExePath), "physdiskwrite.exe", "\"))
     End Sub
@@ -59,6 +66,28 @@ Public Class PhysDiskWriteTests
         gsDescribeDisks(csDisks & vbLf & "disk|\\.\PHYSICALDRIVE10|Tenth Disk|Removable Media|USB|1000000")
         Assert.Equal(DialogResult.OK, gfWriteConfirmed("\\.\PHYSICALDRIVE10", False))
         Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("10")))
+    End Sub
+
+    <Fact>
+    Public Sub ImageLadenOeffnen_WritesToTheSelectedDiskAndWithNoneSelectedToNone()
+        IO.File.WriteAllBytes(IO.Path.Combine(msFolder, "test.img"), moImage)
+        ' A selection holds only once the list's window exists, and showing it reads the drives.
+        Using loStart As New forStart
+            loStart.Show()
+            Application.DoEvents()
+            Dim loOeffnen As ToolStripItem = DirectCast(loStart.livDrives.ContextMenuStrip.Items(0), ToolStripMenuItem).DropDownItems("öffnen")
+
+            loStart.livDrives.Items(0).Selected = True
+            gsClickInTurn(AddressOf gfOpenImage, moOk, gfMessageBoxButton("Yes"), gfMessageBoxButton("OK"))
+            loOeffnen.PerformClick()
+            Assert.Equal(moImage, IO.File.ReadAllBytes(gfDiskFile("1")))
+
+            IO.File.Delete(gfDiskFile("1"))
+            loStart.livDrives.SelectedItems.Clear()
+            gsClickInTurn(AddressOf gfOpenImage, moOk, gfMessageBoxButton("OK"), moAbbrechen)
+            loOeffnen.PerformClick()
+            Assert.Empty(IO.Directory.GetFiles(msFolder, "*.disk"))
+        End Using
     End Sub
 
     <Fact>
