@@ -224,10 +224,10 @@ Module INCL
 		On Error Resume Next
 		Dim lsRet As String = "" 
 
-		' A blank path, "c:\" and "c:" return before the recursive delete. The result is always
-		' "".
-		If Trim(lsPath) = "c:\" _
-			Or Trim(lsPath) = "c:" _
+		' A blank path, "c:\" and "c:", in either case, return before the recursive delete. The
+		' result is always "".
+		If LCase(Trim(lsPath)) = "c:\" _
+			Or LCase(Trim(lsPath)) = "c:" _
 			Or Trim(lsPath) = "" _
 			Then
 			Return lsRet
@@ -254,7 +254,8 @@ Module INCL
 
 	''' <summary>
 	''' Splits at the last "\" and the last ".". For "C:\d\f.txt" this gives Path "C:\d", Filename
-	''' "f.txt" and Extension "txt". Without a "\", Filename is the whole string and Path is "".
+	''' "f.txt" and Extension "txt"; a file name without "." has Extension "". Without a "\",
+	''' Filename is the whole string and Path is "".
 	''' </summary>
 	Public Function gfGetFileName(lsFullPathFilename As String , leOption As enGetFileName) As String
 		On Error Resume Next
@@ -267,7 +268,7 @@ Module INCL
 			Case enGetFileName.Filename
 				lsRet = Mid(lsFullPathFilename, llPos + 1)     
 			Case enGetFileName.Extension
-				lsRet = Mid(lsFullPathFilename, llPosPunkt + 1)     
+				If llPosPunkt > llPos Then lsRet = Mid(lsFullPathFilename, llPosPunkt + 1)
 		End Select
 		Return lsRet
 	End Function
@@ -368,11 +369,14 @@ Module INCL
 				' waits with no limit.
 				lbTimeOut = lpProcess.WaitForExit(llTimeOutSec * 1000)
 				If lbTimeOut = False Then
+					' The handler is switched off, so the error reaches the caller.
+					On Error GoTo 0
 					Err.Raise(810, , "Fehler beim starten des Programmes, Timeout!")
 				End If
 			End If
 		End If
 
+		lpProcess.Dispose()
 		Return lsReturn
 
 	End Function
