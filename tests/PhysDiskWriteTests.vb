@@ -2,6 +2,7 @@ Public Class PhysDiskWriteTests
     Inherits StandInMachine
 
     Private ReadOnly moImage As Byte() = Enumerable.Range(0, 4096).Select(Function(llByte) CByte(llByte Mod 251)).ToArray()
+    Private ReadOnly msImage As String = IO.Path.Combine(msFolder, "test.img")
 
     Private Shared ReadOnly moOk As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butOk, Nothing)
     Private Shared ReadOnly moAbbrechen As Func(Of Form, Button) = Function(loForm) If(TypeOf loForm Is forPhysDiskWrite, DirectCast(loForm, forPhysDiskWrite).butAbbrechen, Nothing)
@@ -9,20 +10,19 @@ Public Class PhysDiskWriteTests
     ''' <summary>Types the image's path into Mono's file dialog and picks its Open button.</summary>
     Private Function gfOpenImage(loForm As Form) As Button
         Dim loOpen As Button = gfMessageBoxButton("Open")(loForm)
-        If loOpen IsNot Nothing Then loForm.Controls.OfType(Of ComboBox)().First(Function(loBox) loBox.DropDownStyle = ComboBoxStyle.DropDown).Text = IO.Path.Combine(msFolder, "test.img")
+        If loOpen IsNot Nothing Then loForm.Controls.OfType(Of ComboBox)().First(Function(loBox) loBox.DropDownStyle = ComboBoxStyle.DropDown).Text = msImage
         Return loOpen
     End Function
 
     Public Sub New()
         goExePhysDiskWrite = New IO.FileInfo(gfSetFilename(gfApplication(enApplication.ExePath), "physdiskwrite.exe", "\"))
+        IO.File.WriteAllBytes(msImage, moImage)
     End Sub
 
-    ''' <summary>Opens the dialog as forStart hands it on, for a new image and the given drive.</summary>
+    ''' <summary>Opens the dialog as forStart hands it on, for the image and the given drive.</summary>
     Private Function gfShowDialog(lsDrive As String, lbRemove2GB As Boolean) As DialogResult
-        Dim lsImage As String = IO.Path.Combine(msFolder, "test.img")
-        IO.File.WriteAllBytes(lsImage, moImage)
         Using loDialog As New forPhysDiskWrite
-            loDialog.fsFullFileName = lsImage
+            loDialog.fsFullFileName = msImage
             loDialog.fsSelectedDrive = lsDrive
             loDialog.chbRemove2GBWarning.Checked = lbRemove2GB
             Return loDialog.ShowDialog()
@@ -70,7 +70,6 @@ Public Class PhysDiskWriteTests
 
     <Fact>
     Public Sub ImageLadenOeffnen_WritesToTheSelectedDiskAndWithNoneSelectedToNone()
-        IO.File.WriteAllBytes(IO.Path.Combine(msFolder, "test.img"), moImage)
         ' A selection holds only once the list's window exists, and showing it reads the drives.
         Using loStart As New forStart
             loStart.Show()
