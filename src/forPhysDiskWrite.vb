@@ -5,20 +5,20 @@ Public Class forPhysDiskWrite
     '<<< Variablen
     Private Sub butOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOk.Click
         On Error Resume Next
-        Dim sTemp As String = ""
-        Dim sTemp2 As String = ""
+        Dim sDriveNumber As String = ""
+        Dim sRemove2GBFlag As String = ""
 
         ' The digits at the end of the drive name are passed as the drive number, e.g. "Disk 3"
         ' gives 3 and "Disk 12" gives 12.
-        sTemp = Mid(fsSelectedDrive, Len(fsSelectedDrive.TrimEnd("0123456789".ToCharArray())) + 1)
+        sDriveNumber = Mid(fsSelectedDrive, Len(fsSelectedDrive.TrimEnd("0123456789".ToCharArray())) + 1)
 
-        If Not IsNumeric(sTemp) Then
+        If Not IsNumeric(sDriveNumber) Then
             MsgBox("Fehler beim bestimmen der ID! Image wurde nicht geladen", MsgBoxStyle.Exclamation, gfApplication(enApplication.Title))
             Exit Sub
         End If
         If chbRemove2GBWarning.Checked Then
             ' The trailing space keeps the flag apart from "-d".
-            sTemp2 = "-u "
+            sRemove2GBFlag = "-u "
         End If
 
         ' Answering No leaves the dialog open and writes nothing.
@@ -27,7 +27,7 @@ Public Class forPhysDiskWrite
 
             ' physdiskwrite [-u] [-y] -d drive-number = file-name
 
-            Shell(goExePhysDiskWrite.FullName & " " & sTemp2 & "-d " & sTemp & " " & Chr(34) & fsFullFileName & Chr(34), AppWinStyle.NormalFocus, True)
+            Shell(goExePhysDiskWrite.FullName & " " & sRemove2GBFlag & "-d " & sDriveNumber & " " & Chr(34) & fsFullFileName & Chr(34), AppWinStyle.NormalFocus, True)
 
             ' Shell waits for the tool to exit, so OK is returned only after the write has ended.
             Me.DialogResult = Windows.Forms.DialogResult.OK
