@@ -16,10 +16,10 @@ Module modGlobal
 
         Dim fRet As Boolean
         Dim leProcess As Process
-        Dim lsRet As String = ""
+        Dim lsOutput As String = ""
         Dim llLoop As Integer = 0
-        Dim sC As String = ""
-        Dim bV As Boolean = False
+        Dim lsChar As String = ""
+        Dim lbVersionFound As Boolean = False
         Dim lsVersion As String = ""
 
         leProcess = New Process
@@ -29,7 +29,7 @@ Module modGlobal
             .StartInfo.FileName = loFilename.FullName
             .Start()
             ' The output is read before waiting, so a full output pipe cannot stall the utility.
-            lsRet = .StandardOutput.ReadToEnd
+            lsOutput = .StandardOutput.ReadToEnd
             .WaitForExit()
         End With
         leProcess.Dispose()
@@ -37,17 +37,17 @@ Module modGlobal
 
         ' The output "tool v0.5.3 ok" yields "v0.5.3". A "v" inside a word also starts the
         ' capture. Output without any "v", or a utility that fails to start, gives False.
-        For llLoop = 1 To Len(lsRet)
-            sC = LCase(Mid(lsRet, llLoop, 1))
-            If sC = "v" Then
-                bV = True
+        For llLoop = 1 To Len(lsOutput)
+            lsChar = LCase(Mid(lsOutput, llLoop, 1))
+            If lsChar = "v" Then
+                lbVersionFound = True
             End If
 
-            If bV = True Then
-                If sC = " " Or sC = vbCr Or sC = vbLf Then
+            If lbVersionFound = True Then
+                If lsChar = " " Or lsChar = vbCr Or lsChar = vbLf Then
                     Exit For
                 Else
-                    lsVersion = lsVersion & sC
+                    lsVersion = lsVersion & lsChar
                 End If
             End If
 
