@@ -22,7 +22,6 @@ Public Class forStart
         Dim lsDriveLetters As String = ""
         Dim lsMediaType As String = ""
         Dim lsInterfaceType As String = ""
-        Dim lsDeviceSize As String = ""
 
         gsSetCursor(Cursors.WaitCursor)
 
@@ -108,7 +107,7 @@ Public Class forStart
 
     Public Sub fsInitDrivesColumnHeader()
         On Error Resume Next
-        Dim cStruct As ColumnHeader
+        Dim lcColHead As ColumnHeader
 
         'set the properties to show a list with full row select
         livDrives.FullRowSelect = True
@@ -117,73 +116,73 @@ Public Class forStart
         ' Single selection keeps SelectedItems(0) as the only write target.
         livDrives.MultiSelect = False
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "DeviceID" : .Text = "Device ID" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "DriveLetters" : .Text = "Zugeordnete Laufwerke" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "Size" : .Text = "Grösse Total" : .TextAlign = HorizontalAlignment.Right
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "Partitions" : .Text = "Anzahl Partitionen" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "Caption" : .Text = "Bezeichnung" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "MediaType" : .Text = "Media Type" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
 
-        cStruct = New ColumnHeader
-        With cStruct
+        lcColHead = New ColumnHeader
+        With lcColHead
             .Name = "Interface" : .Text = "Interface" : .TextAlign = HorizontalAlignment.Left
         End With
-        livDrives.Columns.Add(cStruct)
+        livDrives.Columns.Add(lcColHead)
     End Sub
 
     Public Sub fsInitDrivesContextMenu()
         On Error Resume Next
-        Dim ciStruct As ToolStripItem
+        Dim ltiDropDownItem As ToolStripItem
 
-        Dim aciStruct As ContextMenuStrip = New ContextMenuStrip
-        Dim acieMenuEventListener As EventHandler = AddressOf Me.fsContextMenuEventHandler
+        Dim lcmsContextMenu As ContextMenuStrip = New ContextMenuStrip
+        Dim leMenuEventHandler As EventHandler = AddressOf Me.fsContextMenuEventHandler
 
         goFilesImg = ffReadImages()
 
-        aciStruct.Items.Clear()
+        lcmsContextMenu.Items.Clear()
 
-        Dim amiStruct As ToolStripMenuItem = New ToolStripMenuItem("Image laden")
-        aciStruct.Items.Add(amiStruct)
+        Dim ltmiMenuItem As ToolStripMenuItem = New ToolStripMenuItem("Image laden")
+        lcmsContextMenu.Items.Add(ltmiMenuItem)
 
         ' The item name must be the same lowercase text that fsContextMenuEventHandler matches.
-        ciStruct = New ToolStripMenuItem("Öffnen", Nothing, acieMenuEventListener, "öffnen")
-        amiStruct.DropDownItems.Add(ciStruct)
+        ltiDropDownItem = New ToolStripMenuItem("Öffnen", Nothing, leMenuEventHandler, "öffnen")
+        ltmiMenuItem.DropDownItems.Add(ltiDropDownItem)
 
-        Dim sepNewMenu As New ToolStripSeparator : aciStruct.Items.Add(sepNewMenu)
+        Dim sepNewMenu As New ToolStripSeparator : lcmsContextMenu.Items.Add(sepNewMenu)
         ' ImageList key lookup ignores case, so "aktualisieren" finds the "Aktualisieren" image.
-        amiStruct = New ToolStripMenuItem("Aktualisieren", Me.imlImages.Images("aktualisieren"), acieMenuEventListener, "aktualisieren")
-        aciStruct.Items.Add(amiStruct)
+        ltmiMenuItem = New ToolStripMenuItem("Aktualisieren", Me.imlImages.Images("aktualisieren"), leMenuEventHandler, "aktualisieren")
+        lcmsContextMenu.Items.Add(ltmiMenuItem)
 
-        livDrives.ContextMenuStrip = aciStruct
+        livDrives.ContextMenuStrip = lcmsContextMenu
     End Sub
 
     ''' <summary>
@@ -250,17 +249,17 @@ Public Class forStart
                     .FilterIndex = 1
                 End With
 
-                Dim ldrStruct As DialogResult
-                ldrStruct = Me.ofdDialog.ShowDialog()
-                Select Case ldrStruct
+                Dim ldrResult As DialogResult
+                ldrResult = Me.ofdDialog.ShowDialog()
+                Select Case ldrResult
                     Case System.Windows.Forms.DialogResult.OK
                         forPhysDiskWrite.fsFullFileName = Me.ofdDialog.FileName
                         ' Emptied first, so with no row selected the dialog gets no drive, not the last one.
                         forPhysDiskWrite.fsSelectedDrive = ""
                         forPhysDiskWrite.fsSelectedDrive = Me.livDrives.SelectedItems(0).Text   'DeviceId!
-                        ldrStruct = forPhysDiskWrite.ShowDialog()
+                        ldrResult = forPhysDiskWrite.ShowDialog()
 
-                        If ldrStruct = vbOK Then
+                        If ldrResult = System.Windows.Forms.DialogResult.OK Then
                             MsgBox("PhysDiskWrite beendet.", MsgBoxStyle.Information, gfApplication(enApplication.Title))
                         End If
 
@@ -277,7 +276,7 @@ Public Class forStart
         fsReadDrives()
     End Sub
 
-    Private Sub livDrives_ColumnClick1(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles livDrives.ColumnClick
+    Private Sub livDrives_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles livDrives.ColumnClick
         On Error Resume Next
         gsListViewSortColumn(Me.livDrives, e.Column)
     End Sub
