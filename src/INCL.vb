@@ -330,7 +330,7 @@ Module INCL
 	''' </summary>
 	Public Function gfRunCMD(lsProgramm As String , lsParameter As String , Optional lsWorkingDirectory As String  = "", Optional lbUseShellExecute As Boolean = false, Optional lbWaitForExit As Boolean = false, Optional llTimeOutSec As Long = 0, Optional lbRedirectStandardOutput As Boolean = false, Optional llWindowStyle As ProcessWindowStyle = ProcessWindowStyle.Hidden) As String
 		On Error Resume Next
-		Dim lp As New ProcessStartInfo()
+		Dim loStartInfo As New ProcessStartInfo()
 		Dim lsReturn As String = "" 
 		Dim lbTimeOut As Boolean = false
 		Dim lfFI As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(lsProgramm)
@@ -342,7 +342,7 @@ Module INCL
 		If Right(lsProgramm, 1) <> """" Then lsProgramm = lsProgramm & """"
 		If lsWorkingDirectory = "" Then lsWorkingDirectory = lfFI.DirectoryName
 
-		With lp
+		With loStartInfo
 			.FileName = lsProgramm
 			.Arguments = lsParameter
 			.WorkingDirectory = lsWorkingDirectory
@@ -351,14 +351,13 @@ Module INCL
 			.UseShellExecute = lbUseShellExecute
 		End With
 
-		Dim lpProcess As Process = Process.Start(lp)
+		Dim lpProcess As Process = Process.Start(loStartInfo)
 
 		If lbRedirectStandardOutput Then
 			' The output is read to the end before waiting, so a full output pipe cannot stall the
 			' child process. Redirecting output requires UseShellExecute to be False.
 			lbWaitForExit = True
-			Dim lsOut As IO.StreamReader = lpProcess.StandardOutput
-			lsReturn = lsOut.ReadToEnd
+			lsReturn = lpProcess.StandardOutput.ReadToEnd
 		End If
 
 		If lbWaitForExit Then
