@@ -17,15 +17,17 @@ End Module
 
 Public Class WmiStandInService
 
+    ' Read once, when GetObject creates the service; fsReadDrives gets a new service on every refresh.
+    Private ReadOnly moDisks As List(Of StandInDisk) = gfReadStandInDisks()
+
     ''' <summary>
     ''' Answers "SELECT * FROM Win32_DiskDrive" with every disk, and "ASSOCIATORS OF {Class.DeviceID="key"}
     ''' WHERE AssocClass=..." with the partitions of a disk or the logical disks of a partition; the key
     ''' has its backslashes doubled, as WMI wants it.
     ''' </summary>
     Public Function ExecQuery(lsQuery As String) As Object
-        Dim loDisks As List(Of StandInDisk) = gfReadStandInDisks()
         If Regex.IsMatch(lsQuery, "^\s*SELECT\s+\*\s+FROM\s+Win32_DiskDrive\s*$", RegexOptions.IgnoreCase) Then
-            Return loDisks
+            Return moDisks
         End If
 
         Dim loMatch As Match = Regex.Match(lsQuery,
@@ -34,10 +36,10 @@ Public Class WmiStandInService
             Dim lsKey As String = loMatch.Groups(2).Value.Replace("\\", "\")
             Select Case LCase(loMatch.Groups(1).Value & " " & loMatch.Groups(3).Value)
                 Case "win32_diskdrive win32_diskdrivetodiskpartition"
-                    Return loDisks.Where(Function(loDisk) String.Equals(loDisk.DeviceID, lsKey, StringComparison.OrdinalIgnoreCase)) _
+                    Return moDisks.Where(Function(loDisk) String.Equals(loDisk.DeviceID, lsKey, StringComparison.OrdinalIgnoreCase)) _
                         .SelectMany(Function(loDisk) loDisk.PartitionList).ToList()
                 Case "win32_diskpartition win32_logicaldisktopartition"
-                    Return loDisks.SelectMany(Function(loDisk) loDisk.PartitionList) _
+                    Return moDisks.SelectMany(Function(loDisk) loDisk.PartitionList) _
                         .Where(Function(loPartition) String.Equals(loPartition.DeviceID, lsKey, StringComparison.OrdinalIgnoreCase)) _
                         .SelectMany(Function(loPartition) loPartition.LogicalDisks).ToList()
             End Select
